@@ -1,0 +1,174 @@
+Imports System.IO
+
+''' <summary>Die Aufgaben von GetFTP, durch das echte Form1, wie ein Benutzer es bedient.</summary>
+Public Class Form1Tests
+
+    <Fact>
+    Public Sub StartLiestParameterIniOderSchreibtDieVorgabe()
+        Using u As New Umgebung
+            u.Parameter(4, "a", "b", ".txt")
+            u.Oeffne()
+            Assert.Equal(u.Server, u.Feld("TextBoxServer").Text)
+            Assert.Equal(u.Ziel, u.Feld("TextBoxRechner").Text)
+            Assert.Equal(".txt", u.Feld("TextBoxFilter3").Text)
+            Assert.True(CType(u.Feld("RadioButtonUeberschreibenAeltere"), RadioButton).Checked)
+        End Using
+        Using u As New Umgebung
+            u.Oeffne()
+            Assert.Equal({"", "", "", "", "", "False", "True", "False", "False", "", "", ""}, File.ReadAllLines("Parameter.ini"))
+            Assert.True(CType(u.Feld("RadioButtonUeberschreibenNein"), RadioButton).Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadHoltDieGefiltertenDateien()
+        Using u As New Umgebung
+            For Each name As String In {"a1.txt", "b1.txt", "c1.txt", "a2.csv"}
+                Umgebung.Datei(u.Infos, name, name)
+            Next
+            u.Parameter(2, "a", "b", ".txt")
+            u.Oeffne()
+            Dim log As String = u.Lauf("ButtonDownload")
+            Assert.Equal({"a1.txt", "b1.txt"}, Umgebung.Namen(u.Ziel))
+            Assert.Contains("Eingelesene Dateien: 4", log)
+            Assert.Contains("Gefilterte Dateien: 2", log)
+            Assert.Contains("Kopierte Dateien: 2", log)
+            Assert.Equal("", File.ReadAllText("Log.txt"))
+            Assert.Equal({"Logs/" & Path.GetFileName(Directory.GetFiles("Logs")(0))}, u.Geoeffnet(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadFolgtDemUeberschreibModus()
+        Using u As New Umgebung
+            Umgebung.Datei(u.Infos, "a.txt", "neu")
+            Dim lokal As String = Path.Combine(u.Ziel, "a.txt")
+            u.Parameter(2, "", "", "")
+            u.Oeffne()
+
+            Umgebung.Datei(u.Ziel, "a.txt", "alt")
+            Assert.Contains("Abgelehnte Dateien: 1", u.Lauf("ButtonDownload"))
+            Assert.Equal("alt", File.ReadAllText(lokal))
+
+            u.Modus("Ja")
+            u.Lauf("ButtonDownload")
+            Assert.Equal("neu", File.ReadAllText(lokal))
+
+            u.Modus("Nachfragen")
+            Umgebung.Datei(u.Ziel, "a.txt", "alt")
+            Umgebung.Antworte("^Datei .*berschreiben", "Tab space")
+            u.Lauf("ButtonDownload")
+            Assert.Equal("alt", File.ReadAllText(lokal))
+            Umgebung.Antworte("^Datei .*berschreiben", "space")
+            u.Lauf("ButtonDownload")
+            Assert.Equal("neu", File.ReadAllText(lokal))
+
+            u.Modus("Aeltere")
+            Umgebung.Datei(u.Ziel, "a.txt", "alt", Now.AddYears(1))
+            u.Lauf("ButtonDownload")
+            Assert.Equal("alt", File.ReadAllText(lokal))
+            Umgebung.Datei(u.Ziel, "a.txt", "alt", Now.AddYears(-1))
+            u.Lauf("ButtonDownload")
+            Assert.Equal("neu", File.ReadAllText(lokal))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UploadBringtDieDateienAufDenServer()
+        Using u As New Umgebung
+            Dim server As String = Path.Combine(u.Infos, "a.txt")
+            Umgebung.Datei(u.Infos, "a.txt", "server")
+            Umgebung.Datei(u.Ziel, "a.txt", "lokal", Now.AddYears(-1))
+            Umgebung.Datei(u.Ziel, "x.txt", "x")
+            u.Parameter(2, "", "", "")
+            u.Oeffne()
+
+            Assert.Contains("Abgelehnte Dateien: 1", u.Lauf("ButtonUpload"))
+            Assert.Equal("x", File.ReadAllText(Path.Combine(u.Infos, "x.txt")))
+            Assert.Equal("server", File.ReadAllText(server))
+
+            u.Modus("Aeltere")
+            u.Lauf("ButtonUpload")
+            Assert.Equal("server", File.ReadAllText(server))
+
+            u.Modus("Ja")
+            u.Lauf("ButtonUpload")
+            Assert.Equal("lokal", File.ReadAllText(server))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AbbrechenStopptNachDerLaufendenDatei()
+        Using u As New Umgebung
+            For Each name As String In {"a1.txt", "a2.txt", "a3.txt"}
+                Umgebung.Datei(u.Infos, name, name)
+            Next
+            u.Parameter(2, "", "", "")
+            u.Oeffne()
+            u.Klick("ButtonAbbrechen")
+            Dim log As String = u.Lauf("ButtonDownload")
+            Assert.Single(Umgebung.Namen(u.Ziel))
+            Assert.Contains("Download wurde manuell abgebrochen!", log)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LogDateienOeffnetDasGewaehlteProtokoll()
+        Using u As New Umgebung
+            Directory.CreateDirectory("Logs")
+            Umgebung.Datei("Logs", "x_log.txt", "x")
+            u.Oeffne()
+            Umgebung.Antworte("^Open$", "x underscore l o g period t x t Return")
+            u.Klick("ButtonLogs")
+            Assert.Equal({"Logs/x_log.txt"}, u.Geoeffnet(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SuchenUndBrowseSetzenDenRechnerpfad()
+        Using u As New Umgebung
+            Dim persoenlich As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+            u.Oeffne()
+            ' Der erste Pfeil wählt nur den Baum an; die Knoten sind Desktop, Personal, My Computer.
+            Umgebung.Antworte("^Browse For Folder$", "Down Down Down Return")
+            u.Klick("ButtonBrowseQuelle")
+            Assert.Equal(persoenlich, u.Feld("TextBoxRechner").Text)
+            u.Feld("TextBoxRechner").Text = ""
+            Umgebung.Antworte("^Browse For Folder$", "Down Down Down Down Return")
+            u.Klick("ButtonBrowseZiel")
+            Assert.Equal(persoenlich, u.Feld("TextBoxRechner").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SupportUndWebseiteGehenAnXdgOpen()
+        Using u As New Umgebung
+            u.Oeffne()
+            u.Maus("LinkLabel1")
+            u.Geoeffnet(1)
+            u.Maus("LinkLabel2")
+            Assert.Equal({"mailto:support@vendor.example?subject=GetFTP", "http://www.vendor.example"}, u.Geoeffnet(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BeendenSpeichertOderSchreibtDieVorgabe()
+        Using u As New Umgebung
+            u.Parameter(4, "a", "b", ".txt")
+            u.Oeffne()
+            u.Feld("TextBoxFilter1").Text = "z"
+            Umgebung.Antworte("^Parameter speichern", "space")
+            u.Klick("ButtonBeenden")
+            Assert.Equal({u.Server, "Infos", "ftpuser", "geheim", u.Ziel, "False", "False", "False", "True", "z", "b", ".txt"}, File.ReadAllLines("Parameter.ini"))
+            Assert.Contains(u.Ordner, File.ReadAllText("GetFTPKonsole.bat"))
+
+            File.Delete("GetFTPKonsole.bat")
+            u.Oeffne()
+            Umgebung.Antworte("^Parameter speichern", "Tab space")
+            u.Klick("ButtonBeenden")
+            Assert.Equal({"", "", "", "", "", "False", "True", "False", "False", "", "", ""}, File.ReadAllLines("Parameter.ini"))
+            Assert.Contains(u.Ordner, File.ReadAllText("GetFTPKonsole.bat"))
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,87 @@
+Imports System.IO
+
+''' <summary>GetFTPKonsole als echter Prozess, dann die Regeln, auf denen die Übertragungen ruhen.</summary>
+Public Class KonsoleUndRegelnTests
+
+    ''' <summary>Startet GetFTPKonsole.exe im Arbeitsordner und gibt den Exit-Code zurück.</summary>
+    Private Shared Function Konsole() As Integer
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GetFTPKonsole.exe")
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False})
+            p.WaitForExit()
+            Return p.ExitCode
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub KonsoleLaedtDieGewaehltenDateien()
+        Using u As New Umgebung
+            For Each name As String In {"a1.txt", "b1.txt", "c1.txt", "a2.csv"}
+                Umgebung.Datei(u.Infos, name, name)
+            Next
+            u.Parameter(2, "a", "b", ".txt")
+            Assert.Equal(0, Konsole())
+            Assert.Equal({"a1.txt", "b1.txt"}, Umgebung.Namen(u.Ziel))
+            Assert.Contains("Kopierte Dateien: 2", File.ReadAllText(Directory.GetFiles("Logs")(0)))
+            Assert.Equal("", File.ReadAllText("Log.txt"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NamenAusserhalbDesRechnerpfadsWerdenAbgelehnt()
+        Using u As New Umgebung
+            Process.Start(New ProcessStartInfo("touch", "'..\x.txt'") With {.WorkingDirectory = u.Infos, .UseShellExecute = False}).WaitForExit()
+            Umgebung.Datei(u.Infos, "a.txt", "a")
+            u.Parameter(2, "", "", "")
+            u.Oeffne()
+            Assert.Contains("verweist außerhalb des Zielverzeichnisses", u.Lauf("ButtonDownload"))
+            Assert.Equal(0, Konsole())
+            Assert.Contains("Ungültiger Dateiname: ..\x.txt", File.ReadAllText(Directory.GetFiles("Logs").Max()))
+            Assert.Equal({"a.txt"}, Umgebung.Namen(u.Ziel))
+            Assert.False(File.Exists(Path.Combine(u.Ordner, "x.txt")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LeereListeUndFilter2OhneFilter1ZeigenIhreMeldung()
+        Using u As New Umgebung
+            u.Parameter(2, "", "", "")
+            u.Oeffne()
+            Dim antwort As Process = Umgebung.Antworte("^$", "Return")
+            u.Klick("ButtonDownload")
+            Assert.True(antwort.WaitForExit(5000))
+            Assert.Contains("Es konnten keine Dateien eingelesen werden", File.ReadAllText("Log.txt"))
+
+            Umgebung.Datei(u.Infos, "b.txt", "b")
+            u.Feld("TextBoxFilter2").Text = "b"
+            antwort = Umgebung.Antworte("^$", "Return")
+            u.Klick("ButtonDownload")
+            Assert.True(antwort.WaitForExit(5000))
+            Assert.Empty(Umgebung.Namen(u.Ziel))
+            Assert.False(Directory.Exists("Logs"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VonZweiAnfaengenZaehltNurDerKuerzere()
+        Using u As New Umgebung
+            For Each name As String In {"a1.txt", "ab1.txt", "b.txt"}
+                Umgebung.Datei(u.Infos, name, name)
+            Next
+            u.Parameter(2, "ab", "a", "")
+            u.Oeffne()
+            Dim log As String = u.Lauf("ButtonDownload")
+            Assert.Contains("Gefilterte Dateien: 2", log)
+            Assert.DoesNotContain("Abgelehnte", log)
+            Assert.Equal({"a1.txt", "ab1.txt"}, Umgebung.Namen(u.Ziel))
+
+            For Each name As String In Umgebung.Namen(u.Ziel)
+                File.Delete(Path.Combine(u.Ziel, name))
+            Next
+            u.Feld("TextBoxFilter1").Text = "a"
+            u.Feld("TextBoxFilter2").Text = "ab"
+            Assert.Contains("Gefilterte Dateien: 2", u.Lauf("ButtonDownload"))
+            Assert.Equal({"a1.txt", "ab1.txt"}, Umgebung.Namen(u.Ziel))
+        End Using
+    End Sub
+
+End Class
