@@ -3,6 +3,13 @@ Imports System.IO
 ''' <summary>Die Aufgaben von GetFTP, durch das echte Form1, wie ein Benutzer es bedient.</summary>
 Public Class Form1Tests
 
+    ''' <summary>Die sichtbaren Fenster mit dem Titel GetFTP.</summary>
+    Private Shared Function Fenster() As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^GetFTP$") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return p.StandardOutput.ReadToEnd()
+        End Using
+    End Function
+
     <Fact>
     Public Sub StartLiestParameterIniOderSchreibtDieVorgabe()
         Using u As New Umgebung
@@ -14,8 +21,19 @@ Public Class Form1Tests
             Assert.True(CType(u.Feld("RadioButtonUeberschreibenAeltere"), RadioButton).Checked)
         End Using
         Using u As New Umgebung
-            u.Oeffne()
+            Dim vorher As String = Fenster()
+            Dim nachher As String = vorher
+            Using programm As Process = Umgebung.Starte("GetFTP.exe")
+                For versuch As Integer = 1 To 300
+                    nachher = Fenster()
+                    If nachher <> vorher Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
+                programm.Kill()
+            End Using
+            Assert.NotEqual(vorher, nachher)
             Assert.Equal({"", "", "", "", "", "False", "True", "False", "False", "", "", ""}, File.ReadAllLines("Parameter.ini"))
+            u.Oeffne()
             Assert.True(CType(u.Feld("RadioButtonUeberschreibenNein"), RadioButton).Checked)
         End Using
     End Sub
@@ -56,10 +74,10 @@ Public Class Form1Tests
 
             u.Modus("Nachfragen")
             Umgebung.Datei(u.Ziel, "a.txt", "alt")
-            Umgebung.Antworte("^Datei .*berschreiben", "Tab space")
+            u.Antworte("^Datei .*berschreiben", "Tab space")
             u.Lauf("ButtonDownload")
             Assert.Equal("alt", File.ReadAllText(lokal))
-            Umgebung.Antworte("^Datei .*berschreiben", "space")
+            u.Antworte("^Datei .*berschreiben", "space")
             u.Lauf("ButtonDownload")
             Assert.Equal("neu", File.ReadAllText(lokal))
 
@@ -118,7 +136,7 @@ Public Class Form1Tests
             Directory.CreateDirectory("Logs")
             Umgebung.Datei("Logs", "x_log.txt", "x")
             u.Oeffne()
-            Umgebung.Antworte("^Open$", "x underscore l o g period t x t Return")
+            u.Antworte("^Open$", "x underscore l o g period t x t Return")
             u.Klick("ButtonLogs")
             Assert.Equal({"Logs/x_log.txt"}, u.Geoeffnet(1))
         End Using
@@ -130,11 +148,11 @@ Public Class Form1Tests
             Dim persoenlich As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             u.Oeffne()
             ' Der erste Pfeil wählt nur den Baum an; die Knoten sind Desktop, Personal, My Computer.
-            Umgebung.Antworte("^Browse For Folder$", "Down Down Down Return")
+            u.Antworte("^Browse For Folder$", "Down Down Down Return")
             u.Klick("ButtonBrowseQuelle")
             Assert.Equal(persoenlich, u.Feld("TextBoxRechner").Text)
             u.Feld("TextBoxRechner").Text = ""
-            Umgebung.Antworte("^Browse For Folder$", "Down Down Down Down Return")
+            u.Antworte("^Browse For Folder$", "Down Down Down Down Return")
             u.Klick("ButtonBrowseZiel")
             Assert.Equal(persoenlich, u.Feld("TextBoxRechner").Text)
         End Using
@@ -157,14 +175,14 @@ Public Class Form1Tests
             u.Parameter(4, "a", "b", ".txt")
             u.Oeffne()
             u.Feld("TextBoxFilter1").Text = "z"
-            Umgebung.Antworte("^Parameter speichern", "space")
+            u.Antworte("^Parameter speichern", "space")
             u.Klick("ButtonBeenden")
             Assert.Equal({u.Server, "Infos", "ftpuser", "geheim", u.Ziel, "False", "False", "False", "True", "z", "b", ".txt"}, File.ReadAllLines("Parameter.ini"))
             Assert.Contains(u.Ordner, File.ReadAllText("GetFTPKonsole.bat"))
 
             File.Delete("GetFTPKonsole.bat")
             u.Oeffne()
-            Umgebung.Antworte("^Parameter speichern", "Tab space")
+            u.Antworte("^Parameter speichern", "Tab space")
             u.Klick("ButtonBeenden")
             Assert.Equal({"", "", "", "", "", "False", "True", "False", "False", "", "", ""}, File.ReadAllLines("Parameter.ini"))
             Assert.Contains(u.Ordner, File.ReadAllText("GetFTPKonsole.bat"))

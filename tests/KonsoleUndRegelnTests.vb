@@ -3,10 +3,8 @@ Imports System.IO
 ''' <summary>GetFTPKonsole als echter Prozess, dann die Regeln, auf denen die Übertragungen ruhen.</summary>
 Public Class KonsoleUndRegelnTests
 
-    ''' <summary>Startet GetFTPKonsole.exe im Arbeitsordner und gibt den Exit-Code zurück.</summary>
     Private Shared Function Konsole() As Integer
-        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GetFTPKonsole.exe")
-        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False})
+        Using p As Process = Umgebung.Starte("GetFTPKonsole.exe")
             p.WaitForExit()
             Return p.ExitCode
         End Using
@@ -46,14 +44,14 @@ Public Class KonsoleUndRegelnTests
         Using u As New Umgebung
             u.Parameter(2, "", "", "")
             u.Oeffne()
-            Dim antwort As Process = Umgebung.Antworte("^$", "Return")
+            Dim antwort As Process = u.Antworte("^$", "Return")
             u.Klick("ButtonDownload")
             Assert.True(antwort.WaitForExit(5000))
             Assert.Contains("Es konnten keine Dateien eingelesen werden", File.ReadAllText("Log.txt"))
 
             Umgebung.Datei(u.Infos, "b.txt", "b")
             u.Feld("TextBoxFilter2").Text = "b"
-            antwort = Umgebung.Antworte("^$", "Return")
+            antwort = u.Antworte("^$", "Return")
             u.Klick("ButtonDownload")
             Assert.True(antwort.WaitForExit(5000))
             Assert.Empty(Umgebung.Namen(u.Ziel))
@@ -80,6 +78,7 @@ Public Class KonsoleUndRegelnTests
             u.Feld("TextBoxFilter1").Text = "a"
             u.Feld("TextBoxFilter2").Text = "ab"
             Assert.Contains("Gefilterte Dateien: 2", u.Lauf("ButtonDownload"))
+            Assert.Equal("", u.Feld("TextBoxFilter2").Text)
             Assert.Equal({"a1.txt", "ab1.txt"}, Umgebung.Namen(u.Ziel))
         End Using
     End Sub

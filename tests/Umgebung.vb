@@ -20,6 +20,7 @@ Public Class Umgebung
     Private ReadOnly altesPfad As String = Environment.GetEnvironmentVariable("PATH")
     Private ReadOnly alterOrdner As String = Environment.CurrentDirectory
     Public Fenster As WindowsApplication1.Form1
+    Private ReadOnly Antworten As New List(Of Process)
 
     Public Sub New()
         Directory.CreateDirectory(Infos)
@@ -63,6 +64,11 @@ Public Class Umgebung
         Return Fenster
     End Function
 
+    ''' <summary>Startet GetFTP.exe oder GetFTPKonsole.exe mit Mono im Arbeitsordner.</summary>
+    Public Shared Function Starte(programm As String) As Process
+        Return Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, programm) & """") With {.UseShellExecute = False})
+    End Function
+
     Public Function Feld(name As String) As Control
         Return Fenster.Controls.Find(name, True)(0)
     End Function
@@ -79,9 +85,10 @@ Public Class Umgebung
     ''' Wartet im Hintergrund auf das oberste Fenster, dessen Titel zum Muster passt, und gibt ihm die
     ''' xdotool-Tasten, wie ein Benutzer. Der Klick, der den Dialog öffnet, folgt danach.
     ''' </summary>
-    Public Shared Function Antworte(titel As String, tasten As String) As Process
-        Return Process.Start("sh", "-c ""until w=$(xdotool search --onlyvisible --maxdepth 1 --name '" & titel &
-            "' | grep -vx $(xdotool search --maxdepth 0 --name '')); do sleep 0.2; done; xdotool windowfocus --sync $w sleep 1 key --delay 200 " & tasten & """")
+    Public Function Antworte(titel As String, tasten As String) As Process
+        Antworten.Add(Process.Start("sh", "-c ""until w=$(xdotool search --onlyvisible --maxdepth 1 --name '" & titel &
+            "' | grep -vx $(xdotool search --maxdepth 0 --name '')); do sleep 0.2; done; xdotool windowfocus --sync $w sleep 1 key --delay 200 " & tasten & """"))
+        Return Antworten.Last
     End Function
 
     ''' <summary>Klickt wie ein Benutzer mit der Maus auf das Steuerelement.</summary>
@@ -121,6 +128,9 @@ Public Class Umgebung
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Fenster IsNot Nothing Then Fenster.Dispose()
+        For Each antwort As Process In Antworten.Where(Function(a) Not a.HasExited)
+            antwort.Kill()
+        Next
         ftp.Kill()
         ftp.WaitForExit()
         Environment.CurrentDirectory = alterOrdner
