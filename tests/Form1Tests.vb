@@ -41,9 +41,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub DownloadHoltDieGefiltertenDateien()
         Using u As New Umgebung
-            For Each name As String In {"a1.txt", "b1.txt", "c1.txt", "a2.csv"}
-                Umgebung.Datei(u.Infos, name, name)
-            Next
+            u.AufDemServer("a1.txt", "b1.txt", "c1.txt", "a2.csv")
             u.Parameter(2, "a", "b", ".txt")
             u.Oeffne()
             Dim log As String = u.Lauf("ButtonDownload")
@@ -118,9 +116,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub AbbrechenStopptNachDerLaufendenDatei()
         Using u As New Umgebung
-            For Each name As String In {"a1.txt", "a2.txt", "a3.txt"}
-                Umgebung.Datei(u.Infos, name, name)
-            Next
+            u.AufDemServer("a1.txt", "a2.txt", "a3.txt")
             u.Parameter(2, "", "", "")
             u.Oeffne()
             u.Klick("ButtonAbbrechen")

@@ -13,9 +13,7 @@ Public Class KonsoleUndRegelnTests
     <Fact>
     Public Sub KonsoleLaedtDieGewaehltenDateien()
         Using u As New Umgebung
-            For Each name As String In {"a1.txt", "b1.txt", "c1.txt", "a2.csv"}
-                Umgebung.Datei(u.Infos, name, name)
-            Next
+            u.AufDemServer("a1.txt", "b1.txt", "c1.txt", "a2.csv")
             u.Parameter(2, "a", "b", ".txt")
             Assert.Equal(0, Konsole())
             Assert.Equal({"a1.txt", "b1.txt"}, Umgebung.Namen(u.Ziel))
@@ -62,9 +60,7 @@ Public Class KonsoleUndRegelnTests
     <Fact>
     Public Sub VonZweiAnfaengenZaehltNurDerKuerzere()
         Using u As New Umgebung
-            For Each name As String In {"a1.txt", "ab1.txt", "b.txt"}
-                Umgebung.Datei(u.Infos, name, name)
-            Next
+            u.AufDemServer("a1.txt", "ab1.txt", "b.txt")
             u.Parameter(2, "ab", "a", "")
             u.Oeffne()
             Dim log As String = u.Lauf("ButtonDownload")

@@ -121,6 +121,13 @@ Public Class Umgebung
         Return Directory.GetFiles(ordner).Select(Function(d) Path.GetFileName(d)).OrderBy(Function(d) d).ToArray()
     End Function
 
+    ''' <summary>Legt Dateien ins Serververzeichnis Infos, jede mit ihrem Namen als Inhalt.</summary>
+    Public Sub AufDemServer(ParamArray namen() As String)
+        For Each name As String In namen
+            Datei(Infos, name, name)
+        Next
+    End Sub
+
     Public Shared Sub Datei(ordner As String, name As String, text As String, Optional zeit As Date = Nothing)
         File.WriteAllText(Path.Combine(ordner, name), text)
         If zeit <> Nothing Then File.SetLastWriteTime(Path.Combine(ordner, name), zeit)
