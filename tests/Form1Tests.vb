@@ -87,6 +87,15 @@ Public Class Form1Tests
             u.Lauf("ButtonDownload")
             Assert.Equal("neu", File.ReadAllText(lokal))
         End Using
+        ' Ohne MDTM scheitert die Datumsabfrage: die Datei wird protokolliert, der Lauf geht weiter.
+        Using u As New Umgebung("MDTM")
+            u.AufDemServer("a.txt", "b.txt")
+            Umgebung.Datei(u.Ziel, "a.txt", "alt")
+            u.Parameter(4, "", "", "")
+            u.Oeffne()
+            Assert.Contains("Fehler beim Kopieren der Datei a.txt", u.Lauf("ButtonDownload"))
+            Assert.Equal("b.txt", File.ReadAllText(Path.Combine(u.Ziel, "b.txt")))
+        End Using
     End Sub
 
     <Fact>
@@ -108,8 +117,21 @@ Public Class Form1Tests
             Assert.Equal("server", File.ReadAllText(server))
 
             u.Modus("Ja")
+            u.Feld("TextBoxFilter2").Text = "x"
+            u.Lauf("ButtonUpload")
+            Assert.Equal("server", File.ReadAllText(server))
+            u.Feld("TextBoxFilter2").Text = ""
             u.Lauf("ButtonUpload")
             Assert.Equal("lokal", File.ReadAllText(server))
+        End Using
+        ' Ohne MDTM ist unbekannt, ob die Datei da ist: "Nein" überschreibt sie nicht.
+        Using u As New Umgebung("MDTM")
+            Umgebung.Datei(u.Infos, "a.txt", "server")
+            Umgebung.Datei(u.Ziel, "a.txt", "lokal")
+            u.Parameter(2, "", "", "")
+            u.Oeffne()
+            u.Lauf("ButtonUpload")
+            Assert.Equal("server", File.ReadAllText(Path.Combine(u.Infos, "a.txt")))
         End Using
     End Sub
 

@@ -22,7 +22,8 @@ Public Class Umgebung
     Public Fenster As WindowsApplication1.Form1
     Private ReadOnly Antworten As New List(Of Process)
 
-    Public Sub New()
+    ''' <summary>ohneBefehl: ein FTP-Befehl, den dieser Server nicht kennt, z.B. "MDTM".</summary>
+    Public Sub New(Optional ohneBefehl As String = "")
         Directory.CreateDirectory(Infos)
         Directory.CreateDirectory(Ziel)
         Directory.CreateDirectory(Path.Combine(Ordner, "bin"))
@@ -37,7 +38,7 @@ Public Class Umgebung
         Dim port As Integer = CType(frei.LocalEndpoint, IPEndPoint).Port
         frei.Stop()
         Server = "ftp://127.0.0.1:" & port
-        ftp = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -w -d """ & Path.Combine(Ordner, "ftp") & """ -u ftpuser -P geheim") With {.UseShellExecute = False, .RedirectStandardError = True})
+        ftp = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-c ""import runpy; from pyftpdlib.handlers import FTPHandler; FTPHandler.proto_cmds.pop('" & ohneBefehl & "', None); runpy.run_module('pyftpdlib', run_name='__main__')"" -i 127.0.0.1 -p " & port & " -w -d """ & Path.Combine(Ordner, "ftp") & """ -u ftpuser -P geheim") With {.UseShellExecute = False, .RedirectStandardError = True})
         For versuch As Integer = 1 To 100
             Try
                 Using c As New TcpClient("127.0.0.1", port)

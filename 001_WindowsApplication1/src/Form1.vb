@@ -379,53 +379,63 @@ Public Class Form1
 
             Catch ex As IOException ' Abfrage, ob Dateien überschrieben werden sollen
 
-                If Ueberschreiben = 2 Then
+                ' The second download or the date request can fail as well. That error is logged
+                ' like any other, and the loop goes on with the next file.
+                Try
 
-                    My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Die Datei " & Dateien(i) & " ist schon vorhanden und wird nicht überschrieben. ", True)
-                    abgelehnteDateien = abgelehnteDateien + 1
+                    If Ueberschreiben = 2 Then
 
-                ElseIf Ueberschreiben = 3 Then
-
-                    Dim Titel As String = ("Datei Überschreiben?")
-                    Dim Frage As String = ("Soll die Datei " & Dateien(i) & " überschrieben werden?")
-                    Dim Style As MsgBoxStyle = MsgBoxStyle.YesNo
-                    Dim Antwort As MsgBoxResult = MsgBox(Frage, Style, Titel)
-
-                    If Antwort = vbYes Then
-                        ' True replaces the local file the user confirmed. 100000 is the
-                        ' connection timeout in milliseconds (100 s).
-                        My.Computer.Network.DownloadFile(URI & "\" & Dateien(i), TextBoxRechner.Text & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, True)
-                        kopierteDateien = kopierteDateien + 1
-                    Else
+                        My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Die Datei " & Dateien(i) & " ist schon vorhanden und wird nicht überschrieben. ", True)
                         abgelehnteDateien = abgelehnteDateien + 1
+
+                    ElseIf Ueberschreiben = 3 Then
+
+                        Dim Titel As String = ("Datei Überschreiben?")
+                        Dim Frage As String = ("Soll die Datei " & Dateien(i) & " überschrieben werden?")
+                        Dim Style As MsgBoxStyle = MsgBoxStyle.YesNo
+                        Dim Antwort As MsgBoxResult = MsgBox(Frage, Style, Titel)
+
+                        If Antwort = vbYes Then
+                            ' True replaces the local file the user confirmed. 100000 is the
+                            ' connection timeout in milliseconds (100 s).
+                            My.Computer.Network.DownloadFile(URI & "\" & Dateien(i), TextBoxRechner.Text & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, True)
+                            kopierteDateien = kopierteDateien + 1
+                        Else
+                            abgelehnteDateien = abgelehnteDateien + 1
+                        End If
+
+                    ElseIf Ueberschreiben = 4 Then
+
+                        'Zuerst Datum des Servers checken
+                        Dim DatumRequest As FtpWebRequest = CType(WebRequest.Create(URI & "\" & Dateien(i)), FtpWebRequest)
+                        DatumRequest.Method = WebRequestMethods.Ftp.GetDateTimestamp
+                        DatumRequest.Credentials = New NetworkCredential(TextBoxUsername.Text, TextBoxPasswort.Text)
+                        Using DatumResponse As FtpWebResponse = CType(DatumRequest.GetResponse(), FtpWebResponse)
+
+                            ' Downloads only when the server copy is newer than the local file's
+                            ' modification time.
+                            If DatumResponse.LastModified > FileDateTime(TextBoxRechner.Text & "\" & Dateien(i)) Then
+                                My.Computer.Network.DownloadFile(URI & "\" & Dateien(i), TextBoxRechner.Text & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, True)
+                                kopierteDateien = kopierteDateien + 1
+                            Else
+                                abgelehnteDateien = abgelehnteDateien + 1
+                            End If
+
+                        End Using
+
+                    Else
+
+                        Dim Zeitpunkt As DateTime = Now
+                        My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Fehler beim Kopieren der Datei " & Dateien(i) & " um " & Zeitpunkt & vbCrLf & " -> " & ex.Message, True)
+
                     End If
 
-                ElseIf Ueberschreiben = 4 Then
-
-                    'Zuerst Datum des Servers checken
-                    Dim DatumRequest As FtpWebRequest = CType(WebRequest.Create(URI & "\" & Dateien(i)), FtpWebRequest)
-                    DatumRequest.Method = WebRequestMethods.Ftp.GetDateTimestamp
-                    DatumRequest.Credentials = New NetworkCredential(TextBoxUsername.Text, TextBoxPasswort.Text)
-                    Dim DatumResponse As FtpWebResponse = CType(DatumRequest.GetResponse(), FtpWebResponse)
-
-                    ' Downloads only when the server copy is newer than the local file's
-                    ' modification time.
-                    If DatumResponse.LastModified > FileDateTime(TextBoxRechner.Text & "\" & Dateien(i)) Then
-                        My.Computer.Network.DownloadFile(URI & "\" & Dateien(i), TextBoxRechner.Text & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, True)
-                        kopierteDateien = kopierteDateien + 1
-                    Else
-                        abgelehnteDateien = abgelehnteDateien + 1
-                    End If
-
-                    DatumResponse.Close()
-
-
-                Else
+                Catch ex2 As Exception
 
                     Dim Zeitpunkt As DateTime = Now
-                    My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Fehler beim Kopieren der Datei " & Dateien(i) & " um " & Zeitpunkt & vbCrLf & " -> " & ex.Message, True)
+                    My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Fehler beim Kopieren der Datei " & Dateien(i) & " um " & Zeitpunkt & vbCrLf & "--> " & ex2.Message, True)
 
-                End If
+                End Try
 
             Catch ex As Exception
 
@@ -604,12 +614,15 @@ Public Class Form1
 
             Dim filter2 As String = TextBoxFilter2.Text
 
-            If TextBoxFilter1.Text.Equals(Microsoft.VisualBasic.Left(TextBoxFilter2.Text, TextBoxFilter1.Text.Length)) Then
+            ' An empty filter1 is a prefix of everything, so it must not clear filter2. Filter2 then
+            ' filters alone, like a filter2 that is a prefix of filter1.
+            If TextBoxFilter1.Text.Length > 0 And TextBoxFilter1.Text.Equals(Microsoft.VisualBasic.Left(TextBoxFilter2.Text, TextBoxFilter1.Text.Length)) Then
 
                 TextBoxFilter2.Text = ""
 
-            ElseIf TextBoxFilter2.Text.Equals(Microsoft.VisualBasic.Left(TextBoxFilter1.Text, TextBoxFilter2.Text.Length)) Then
+            ElseIf TextBoxFilter1.Text.Length = 0 Or TextBoxFilter2.Text.Equals(Microsoft.VisualBasic.Left(TextBoxFilter1.Text, TextBoxFilter2.Text.Length)) Then
 
+                Filtern1Aktiv = True
                 TextBoxFilter1.Text = ""
                 gefilterteDateien = 0
 
@@ -694,41 +707,43 @@ Public Class Form1
                         Dim DatumRequest As FtpWebRequest = CType(WebRequest.Create(URI & "\" & Dateien(i)), FtpWebRequest)
                         DatumRequest.Method = WebRequestMethods.Ftp.GetDateTimestamp
                         DatumRequest.Credentials = New NetworkCredential(TextBoxUsername.Text, TextBoxPasswort.Text)
-                        Dim DatumResponse As FtpWebResponse = CType(DatumRequest.GetResponse(), FtpWebResponse)
+                        Using DatumResponse As FtpWebResponse = CType(DatumRequest.GetResponse(), FtpWebResponse)
 
-                        If Ueberschreiben = 2 Then
+                            If Ueberschreiben = 2 Then
 
-                            abgelehnteDateien = abgelehnteDateien + 1
-
-                        ElseIf Ueberschreiben = 3 Then
-
-                            Dim Titel As String = ("Datei Überschreiben?")
-                            Dim Frage As String = ("Soll die Datei " & Dateien(i) & " überschrieben werden?")
-                            Dim Style As MsgBoxStyle = MsgBoxStyle.YesNo
-                            Dim Antwort As MsgBoxResult = MsgBox(Frage, Style, Titel)
-
-                            If Antwort = vbYes Then
-                                My.Computer.Network.UploadFile(TextBoxRechner.Text & "\" & Dateien(i), URI & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, Overwrite)
-                                kopierteDateien = kopierteDateien + 1
-                            Else
                                 abgelehnteDateien = abgelehnteDateien + 1
+
+                            ElseIf Ueberschreiben = 3 Then
+
+                                Dim Titel As String = ("Datei Überschreiben?")
+                                Dim Frage As String = ("Soll die Datei " & Dateien(i) & " überschrieben werden?")
+                                Dim Style As MsgBoxStyle = MsgBoxStyle.YesNo
+                                Dim Antwort As MsgBoxResult = MsgBox(Frage, Style, Titel)
+
+                                If Antwort = vbYes Then
+                                    My.Computer.Network.UploadFile(TextBoxRechner.Text & "\" & Dateien(i), URI & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, Overwrite)
+                                    kopierteDateien = kopierteDateien + 1
+                                Else
+                                    abgelehnteDateien = abgelehnteDateien + 1
+                                End If
+
+                            ElseIf Ueberschreiben = 4 Then
+
+                                ' Uploads only when the local file is newer than the server copy.
+                                If DatumResponse.LastModified < FileDateTime(TextBoxRechner.Text & "\" & Dateien(i)) Then
+                                    My.Computer.Network.UploadFile(TextBoxRechner.Text & "\" & Dateien(i), URI & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, Overwrite)
+                                    kopierteDateien = kopierteDateien + 1
+                                Else
+                                    abgelehnteDateien = abgelehnteDateien + 1
+                                End If
+
                             End If
 
-                        ElseIf Ueberschreiben = 4 Then
+                        End Using
 
-                            ' Uploads only when the local file is newer than the server copy.
-                            If DatumResponse.LastModified < FileDateTime(TextBoxRechner.Text & "\" & Dateien(i)) Then
-                                My.Computer.Network.UploadFile(TextBoxRechner.Text & "\" & Dateien(i), URI & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, Overwrite)
-                                kopierteDateien = kopierteDateien + 1
-                            Else
-                                abgelehnteDateien = abgelehnteDateien + 1
-                            End If
+                    Catch ex As WebException When TypeOf ex.Response Is FtpWebResponse AndAlso CType(ex.Response, FtpWebResponse).StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable
 
-                        End If
-
-                    Catch ex As Exception
-
-                        ' Hier wird eine neue Datei übertragen, da ein Fehler verursacht wird, sobald der Server keinen Timestamp liefern kann. (Beim Upload)
+                        ' Hier wird eine neue Datei übertragen, da der Server mit 550 meldet, dass er die Datei nicht hat. Jeder andere Fehler geht in den Catch unten, damit nichts überschrieben wird. (Beim Upload)
                         My.Computer.Network.UploadFile(TextBoxRechner.Text & "\" & Dateien(i), URI & "\" & Dateien(i), TextBoxUsername.Text, TextBoxPasswort.Text, False, 100000, Overwrite)
                         kopierteDateien = kopierteDateien + 1
 
