@@ -19,6 +19,20 @@ Public Class KonsoleUndRegelnTests
             Assert.Equal({"a1.txt", "b1.txt"}, Umgebung.Namen(u.Ziel))
             Assert.Contains("Kopierte Dateien: 2", File.ReadAllText(Directory.GetFiles("Logs")(0)))
             Assert.Equal("", File.ReadAllText("Log.txt"))
+            ' Nur der zweite Anfang ist gesetzt: er filtert allein.
+            Threading.Thread.Sleep(1100)
+            u.Parameter(2, "", "c", "")
+            Assert.Equal(0, Konsole())
+            Assert.Equal({"a1.txt", "b1.txt", "c1.txt"}, Umgebung.Namen(u.Ziel))
+        End Using
+        ' Ohne MDTM scheitert die Datumsabfrage: die Datei wird protokolliert, der Lauf geht weiter.
+        Using u As New Umgebung("MDTM")
+            u.AufDemServer("a.txt", "b.txt")
+            Umgebung.Datei(u.Ziel, "a.txt", "alt")
+            u.Parameter(4, "", "", "")
+            Assert.Equal(0, Konsole())
+            Assert.Contains("Fehler beim Kopieren der Datei a.txt", File.ReadAllText(Directory.GetFiles("Logs")(0)))
+            Assert.True(File.Exists(Path.Combine(u.Ziel, "b.txt")))
         End Using
     End Sub
 

@@ -112,6 +112,8 @@ Module Module1
             End Using
         Catch ex As Exception
             My.Computer.FileSystem.WriteAllText("Log.txt", "Fehler beim Einlesen!" & vbCrLf & "--> " & ex.Message & vbCrLf, True)
+            ' A failed or broken listing is not copied, not even in part.
+            ReDim Dateien(-1)
 
         End Try
         'Filtern der Dateien nach Extension
@@ -128,9 +130,12 @@ Module Module1
         If Filter2.Length > 0 Then
             Dim Filter As String = Filter2
             'Korrektur, falls selber Filter verwendet wurde
-            If Filter1.Equals(Left(Filter2, Filter1.Length)) Then
+            ' An empty Filter1 is a prefix of everything, so it must not clear Filter2. Filter2 then
+            ' filters alone, like a Filter2 that is a prefix of Filter1.
+            If Filter1.Length > 0 And Filter1.Equals(Left(Filter2, Filter1.Length)) Then
                 Filter2 = ""
-            ElseIf Filter2.Equals(Left(Filter1, Filter2.Length)) Then
+            ElseIf Filter1.Length = 0 Or Filter2.Equals(Left(Filter1, Filter2.Length)) Then
+                filter1Ein = True
                 Filter1 = ""
                 geFiltert = 0
                 geFilterteDateien = filtern1(Filter, Dateien, geFiltert)
@@ -233,37 +238,44 @@ Module Module1
 
             Catch ex As IOException
                 'Fehlerbehandlung bei Konflikt -> Abfrage welcher Modus gewählt wurde
-                If Ueberschreiben = 2 Then
-                    My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Die Datei " & Dateien(x) & " ist schon vorhanden und wird nicht überschrieben. ", True)
-                    Fertige += 1
-                ElseIf Ueberschreiben = 3 Then
-                    Dim title As String = "Datei Überschreiben?"
-                    Dim text As String = "Soll die Datei " & Dateien(x) & " überschrieben werden?"
-                    Dim style As MsgBoxStyle = MsgBoxStyle.YesNo
-                    Dim response As MsgBoxResult = MsgBox(text, style, title)
-                    If response = MsgBoxResult.Yes Then
-                        My.Computer.Network.DownloadFile(URI & "\" & Dateien(x), lokalerPfad(Dateien(x)), User, Passwort, showUI:=False, Connectiontimeout:=100000, Overwrite:=True)
-                        gelesen += 1
-                    Else
+                ' The second download or the date request can fail as well. That error is logged
+                ' like any other, and the loop goes on with the next file.
+                Try
+                    If Ueberschreiben = 2 Then
+                        My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Die Datei " & Dateien(x) & " ist schon vorhanden und wird nicht überschrieben. ", True)
                         Fertige += 1
-                    End If
+                    ElseIf Ueberschreiben = 3 Then
+                        Dim title As String = "Datei Überschreiben?"
+                        Dim text As String = "Soll die Datei " & Dateien(x) & " überschrieben werden?"
+                        Dim style As MsgBoxStyle = MsgBoxStyle.YesNo
+                        Dim response As MsgBoxResult = MsgBox(text, style, title)
+                        If response = MsgBoxResult.Yes Then
+                            My.Computer.Network.DownloadFile(URI & "\" & Dateien(x), lokalerPfad(Dateien(x)), User, Passwort, showUI:=False, Connectiontimeout:=100000, Overwrite:=True)
+                            gelesen += 1
+                        Else
+                            Fertige += 1
+                        End If
 
-                ElseIf Ueberschreiben = 4 Then
-                    Dim listRequest As Net.FtpWebRequest = Net.WebRequest.Create(URI & "\" & Dateien(x))
-                    listRequest.Method = Net.WebRequestMethods.Ftp.GetDateTimestamp
-                    listRequest.Credentials = New Net.NetworkCredential(User, Passwort)
-                    Dim listResponse As Net.FtpWebResponse = listRequest.GetResponse()
-                    If listResponse.LastModified > FileSystem.FileDateTime(lokalerPfad(Dateien(x))) Then
-                        My.Computer.Network.DownloadFile(URI & "\" & Dateien(x), lokalerPfad(Dateien(x)), User, Passwort, showUI:=False, Connectiontimeout:=100000, Overwrite:=True)
-                        gelesen += 1
+                    ElseIf Ueberschreiben = 4 Then
+                        Dim listRequest As Net.FtpWebRequest = Net.WebRequest.Create(URI & "\" & Dateien(x))
+                        listRequest.Method = Net.WebRequestMethods.Ftp.GetDateTimestamp
+                        listRequest.Credentials = New Net.NetworkCredential(User, Passwort)
+                        Using listResponse As Net.FtpWebResponse = listRequest.GetResponse()
+                            If listResponse.LastModified > FileSystem.FileDateTime(lokalerPfad(Dateien(x))) Then
+                                My.Computer.Network.DownloadFile(URI & "\" & Dateien(x), lokalerPfad(Dateien(x)), User, Passwort, showUI:=False, Connectiontimeout:=100000, Overwrite:=True)
+                                gelesen += 1
+                            Else
+                                Fertige += 1
+                            End If
+                        End Using
                     Else
-                        Fertige += 1
+                        Dim Zeitpunkt As Date = Now
+                        My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Fehler beim Kopieren der Datei " & Dateien(x) & " um " & Zeitpunkt & vbCrLf & "--> " & ex.Message, True)
                     End If
-                    listResponse.Close()
-                Else
+                Catch ex2 As Exception
                     Dim Zeitpunkt As Date = Now
-                    My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Fehler beim Kopieren der Datei " & Dateien(x) & " um " & Zeitpunkt & vbCrLf & "--> " & ex.Message, True)
-                End If
+                    My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Fehler beim Kopieren der Datei " & Dateien(x) & " um " & Zeitpunkt & vbCrLf & "--> " & ex2.Message, True)
+                End Try
 
 
             Catch ex As Exception
