@@ -141,7 +141,8 @@ Public Class Form1Tests
             u.AufDemServer("a1.txt", "a2.txt", "a3.txt")
             u.Parameter(2, "", "", "")
             u.Oeffne()
-            u.Klick("ButtonAbbrechen")
+            ' Der Mausklick wartet in der Warteschlange, bis die Schleife nach der ersten Datei DoEvents ruft.
+            u.Maus("ButtonAbbrechen")
             Dim log As String = u.Lauf("ButtonDownload")
             Assert.Single(Umgebung.Namen(u.Ziel))
             Assert.Contains("Download wurde manuell abgebrochen!", log)

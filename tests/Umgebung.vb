@@ -95,7 +95,7 @@ Public Class Umgebung
     ''' <summary>Klickt wie ein Benutzer mit der Maus auf das Steuerelement.</summary>
     Public Sub Maus(name As String)
         Dim punkt As Drawing.Point = Feld(name).PointToScreen(New Drawing.Point(5, 5))
-        Process.Start("xdotool", "mousemove " & punkt.X & " " & punkt.Y & " click 1")
+        Process.Start("xdotool", "mousemove " & punkt.X & " " & punkt.Y & " click 1").WaitForExit()
     End Sub
 
     ''' <summary>Was xdg-open bekam, eine Zeile je Aufruf; wartet, bis es so viele sind.</summary>

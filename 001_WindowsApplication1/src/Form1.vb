@@ -10,7 +10,8 @@ Public Class Form1
     Dim Overwrite As Boolean
     Dim URI As String
     ''' <summary>
-    ''' Set by ButtonAbbrechen, then read and reset by the download and upload loops.
+    ''' Set by ButtonAbbrechen, then read by the download and upload loops. Each transfer resets it
+    ''' first, so a click while none runs does not stop the next one.
     ''' </summary>
     Dim abbrechen As Boolean = False
 
@@ -193,6 +194,8 @@ Public Class Form1
 
             MessageBox.Show("Fehler beim Einlesen der Dateien: " & ex.Message)
             My.Computer.FileSystem.WriteAllText("Log.txt", "Fehler beim Einlesen!" & vbCrLf & "--> " & ex.Message & vbCrLf, True)
+            ' A failed or broken listing is not downloaded, not even in part.
+            ReDim Dateien(-1)
 
         End Try
 
@@ -355,6 +358,7 @@ Public Class Form1
         ' The last index equals Maximum, so the bar is full on the last file. One file gives
         ' Maximum 0.
         ProgressBar1.Maximum = Dateien.Length - 1
+        abbrechen = False
 
         ButtonAbbrechen.Select()
 
@@ -554,7 +558,7 @@ Public Class Form1
             'Einlesen der Daten, Zeilenweise
             Dim geleseneZeilen As Integer = 0
             Dim LokaleDateien() As String = (My.Computer.FileSystem.GetFiles(TextBoxRechner.Text)).ToArray
-            Dim TextLaenge As Integer = TextBoxRechner.Text.Length
+            Dim TextLaenge As Integer = TextBoxRechner.Text.TrimEnd("\"c, "/"c).Length
             Dim Laenge As Integer
             Dim abschneiden As Integer
             Dim DateiZaehler As Integer = 0
@@ -564,8 +568,8 @@ Public Class Form1
                 Laenge = Datei.Length
 
                 ' Strips the folder and its separator from the full path. "C:\Ziel" is 7
-                ' characters and "C:\Ziel\a.txt" is 13, so 13 - 7 - 1 = 5 keeps "a.txt". This
-                ' assumes TextBoxRechner has no trailing "\".
+                ' characters and "C:\Ziel\a.txt" is 13, so 13 - 7 - 1 = 5 keeps "a.txt". A trailing
+                ' "\", as in a drive root "C:\", is not counted in TextLaenge.
                 abschneiden = Laenge - TextLaenge - 1
                 Dateien(DateiZaehler) = Microsoft.VisualBasic.Right(Datei, abschneiden)
 
@@ -577,11 +581,12 @@ Public Class Form1
 
             Next
 
-            ' Length 1 means only the spare slot exists. The trim that removes it runs only when
-            ' at least one file was read.
+            ' Length 1 means only the spare slot exists. Both branches trim it, so an empty folder
+            ' gives a zero-length array and nothing is uploaded.
             If Dateien.Length <= 1 Then
                 MessageBox.Show("Es wurden keine Daten eingelesen!" & vbCrLf & "Bitte Quellpfad kontrollieren.")
                 My.Computer.FileSystem.WriteAllText("Log.txt", "Es konnten keine Dateien eingelesen werden" & vbCrLf & vbCrLf, True)
+                ReDim Dateien(-1)
             Else
                 My.Computer.FileSystem.WriteAllText("Log.txt", "Eingelesene Dateien: " & geleseneZeilen, True)
                 ReDim Preserve Dateien(Dateien.Length - 2)
@@ -592,6 +597,7 @@ Public Class Form1
 
             MessageBox.Show("Fehler beim Einlesen der Dateien: " & ex.Message)
             My.Computer.FileSystem.WriteAllText("Log.txt", "Fehler beim Einlesen!" & vbCrLf & vbCrLf, True)
+            ReDim Dateien(-1)
 
         End Try
 
@@ -683,6 +689,7 @@ Public Class Form1
         Dim LogNamen As String
 
         ProgressBar1.Maximum = Dateien.Length - 1
+        abbrechen = False
 
         For i = 0 To (Dateien.Length - 1)
 
@@ -815,7 +822,7 @@ Public Class Form1
                 Dim LogPfad As String = "Logs\" & OFD.SafeFileName
                 Process.Start(LogPfad)
             Catch ex As Exception
-
+                MessageBox.Show("Fehler beim Öffnen des Protokolls: " & ex.Message)
             End Try
         End If
 
