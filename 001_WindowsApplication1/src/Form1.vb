@@ -35,9 +35,7 @@ Public Class Form1
             My.Computer.FileSystem.WriteAllText("Parameter.ini", vbCrLf, True)
         End If
 
-        Dim read As New IO.StreamReader("Parameter.ini")
-
-        Using read
+        Using read As New IO.StreamReader("Parameter.ini")
 
             TextBoxServer.Text = read.ReadLine()
             TextBoxServerVerz.Text = read.ReadLine
@@ -151,9 +149,7 @@ Public Class Form1
             Request.Method = WebRequestMethods.Ftp.ListDirectory
             Request.Credentials = New NetworkCredential(TextBoxUsername.Text, TextBoxPasswort.Text)
             Dim response As FtpWebResponse = CType(Request.GetResponse(), FtpWebResponse)
-            Dim streamReader As New StreamReader(response.GetResponseStream)
-
-            Using streamReader
+            Using streamReader As New StreamReader(response.GetResponseStream)
 
                 Dim geleseneZeile As Integer = 0
 
@@ -168,7 +164,7 @@ Public Class Form1
                         ' The array always keeps one empty slot at the end. Each accepted name
                         ' fills that slot, then the array grows by one to make a new spare. Three
                         ' names give length 4 here.
-                        Dateien((Dateien.Length - 1)) = DateiName
+                        Dateien(Dateien.Length - 1) = DateiName
                         geleseneZeile = geleseneZeile + 1
                         ReDim Preserve Dateien(Dateien.Length)
                     End If
@@ -291,7 +287,6 @@ Public Class Form1
     ''' </summary>
     Private Function filtern1(filter As String, Dateien() As String, ByRef gefilterteDateien As Integer) As String()
 
-        Dim filter1 As String = filter
         Dim gefilterteListe1(0) As String
         Dim vorne As String
 
@@ -299,8 +294,8 @@ Public Class Form1
 
             vorne = Microsoft.VisualBasic.Left(Dateien(i), filter.Length)
 
-            If vorne.Equals(filter1) Then
-                gefilterteListe1((gefilterteListe1.Length - 1)) = Dateien(i)
+            If vorne.Equals(filter) Then
+                gefilterteListe1(gefilterteListe1.Length - 1) = Dateien(i)
                 gefilterteDateien = gefilterteDateien + 1
                 ReDim Preserve gefilterteListe1(gefilterteListe1.Length)
             End If
@@ -321,7 +316,7 @@ Public Class Form1
     ''' </summary>
     Private Function filtern2(Dateien() As String, ByRef gefilterteDateien As Integer) As String()
 
-        Dim filter1 As String = TextBoxFilter3.Text
+        Dim filter3 As String = TextBoxFilter3.Text
         Dim gefilterteListe1(0) As String
         Dim hinten As String
 
@@ -329,10 +324,10 @@ Public Class Form1
 
             ' Right takes the last characters for a suffix match, e.g. ".txt" keeps "a.txt" and
             ' drops "a.csv".
-            hinten = Microsoft.VisualBasic.Right(Dateien(i), TextBoxFilter3.Text.Length)
+            hinten = Microsoft.VisualBasic.Right(Dateien(i), filter3.Length)
 
-            If hinten.Equals(filter1) Then
-                gefilterteListe1((gefilterteListe1.Length - 1)) = Dateien(i)
+            If hinten.Equals(filter3) Then
+                gefilterteListe1(gefilterteListe1.Length - 1) = Dateien(i)
                 gefilterteDateien = gefilterteDateien + 1
                 ReDim Preserve gefilterteListe1(gefilterteListe1.Length)
             End If
@@ -394,8 +389,8 @@ Public Class Form1
 
                     ElseIf Ueberschreiben = 3 Then
 
-                        Dim Titel As String = ("Datei Überschreiben?")
-                        Dim Frage As String = ("Soll die Datei " & Dateien(i) & " überschrieben werden?")
+                        Dim Titel As String = "Datei Überschreiben?"
+                        Dim Frage As String = "Soll die Datei " & Dateien(i) & " überschrieben werden?"
                         Dim Style As MsgBoxStyle = MsgBoxStyle.YesNo
                         Dim Antwort As MsgBoxResult = MsgBox(Frage, Style, Titel)
 
@@ -547,7 +542,6 @@ Public Class Form1
     Private Function leseDateienUpload() As String()
 
         Dim Dateien(0) As String
-        Dim DateiName As String
 
         Try
 
@@ -557,7 +551,7 @@ Public Class Form1
 
             'Einlesen der Daten, Zeilenweise
             Dim geleseneZeilen As Integer = 0
-            Dim LokaleDateien() As String = (My.Computer.FileSystem.GetFiles(TextBoxRechner.Text)).ToArray
+            Dim LokaleDateien() As String = My.Computer.FileSystem.GetFiles(TextBoxRechner.Text).ToArray
             Dim TextLaenge As Integer = TextBoxRechner.Text.TrimEnd("\"c, "/"c).Length
             Dim Laenge As Integer
             Dim abschneiden As Integer
@@ -722,8 +716,8 @@ Public Class Form1
 
                             ElseIf Ueberschreiben = 3 Then
 
-                                Dim Titel As String = ("Datei Überschreiben?")
-                                Dim Frage As String = ("Soll die Datei " & Dateien(i) & " überschrieben werden?")
+                                Dim Titel As String = "Datei Überschreiben?"
+                                Dim Frage As String = "Soll die Datei " & Dateien(i) & " überschrieben werden?"
                                 Dim Style As MsgBoxStyle = MsgBoxStyle.YesNo
                                 Dim Antwort As MsgBoxResult = MsgBox(Frage, Style, Titel)
 
@@ -759,7 +753,6 @@ Public Class Form1
 
             Catch ex As Exception
 
-                Dim Zeitpunkt As DateTime = Now
                 My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Fehler beim Kopieren der Datei " & Dateien(i) & vbCrLf & " -> " & ex.Message & vbCrLf & URI & "\" & Dateien(i), True)
 
             End Try
@@ -845,8 +838,8 @@ Public Class Form1
         ' reads it.
         My.Computer.FileSystem.WriteAllText("Parameter.ini", "", False)
 
-        Dim Titel As String = ("Parameter speichern?")
-        Dim Frage As String = ("Sollen die Parameter für die nächste Sitzung gespeichert werden?")
+        Dim Titel As String = "Parameter speichern?"
+        Dim Frage As String = "Sollen die Parameter für die nächste Sitzung gespeichert werden?"
         Dim Style As MsgBoxStyle = MsgBoxStyle.YesNo
         Dim Antwort As MsgBoxResult = MsgBox(Frage, Style, Titel)
 
@@ -898,7 +891,7 @@ Public Class Form1
         ' this run before starting GetFTPKonsole.
         My.Computer.FileSystem.WriteAllText("GetFTPKonsole.bat", "cd.. " & vbCrLf, False)
         My.Computer.FileSystem.WriteAllText("GetFTPKonsole.bat", "cd ", True)
-        Dim path As String = My.Computer.FileSystem.CurrentDirectory.ToString()
+        Dim path As String = My.Computer.FileSystem.CurrentDirectory
         My.Computer.FileSystem.WriteAllText("GetFTPKonsole.bat", path & vbCrLf, True)
         My.Computer.FileSystem.WriteAllText("GetFTPKonsole.bat", "start GetFTPKonsole", True)
 
