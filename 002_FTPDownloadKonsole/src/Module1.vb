@@ -80,8 +80,8 @@ Module Module1
         Dim Dateien(0) As String
         'Auflisten des Verzeichnisses
         Try
-            Dim Stunde As Date = Now
-            My.Computer.FileSystem.WriteAllText("Log.txt", "Beginn Einlesen: " & Stunde & vbCrLf, True)
+            Dim BeginnEinlesen As Date = Now
+            My.Computer.FileSystem.WriteAllText("Log.txt", "Beginn Einlesen: " & BeginnEinlesen & vbCrLf, True)
             Dim listRequest As Net.FtpWebRequest = Net.WebRequest.Create(URI)
             listRequest.Method = Net.WebRequestMethods.Ftp.ListDirectory
             listRequest.Credentials = New Net.NetworkCredential(User, Passwort)
@@ -118,14 +118,14 @@ Module Module1
         End Try
         'Filtern der Dateien nach Extension
         Dim geFiltert As Integer = 0
-        Dim geFilterteDateien(0) As String
+        Dim gefilterteListe1(0) As String
         Dim filter1Ein As Boolean = False
         Dim filter2Ein As Boolean = False
         'Filter optional -> keine Ahnung ob Dateiname mit "a" oder "b" beginnt, z.B.
         If Filter1.Length > 0 Then
             filter1Ein = True
             Dim Filter As String = Filter1
-            geFilterteDateien = filtern1(Filter, Dateien, geFiltert)
+            gefilterteListe1 = filtern1(Filter, Dateien, geFiltert)
         End If
         If Filter2.Length > 0 Then
             Dim Filter As String = Filter2
@@ -138,16 +138,16 @@ Module Module1
                 filter1Ein = True
                 Filter1 = ""
                 geFiltert = 0
-                geFilterteDateien = filtern1(Filter, Dateien, geFiltert)
+                gefilterteListe1 = filtern1(Filter, Dateien, geFiltert)
                 'Keine gemeinsamen Buchstaben -> klassischer Fall
             Else
                 ' Different prefixes select different files, so the two lists are appended. The
                 ' counter keeps adding to the Filter1 count.
-                Dim temporär As String() = filtern1(Filter, Dateien, geFiltert)
+                Dim gefilterteListe2 As String() = filtern1(Filter, Dateien, geFiltert)
                 'Zusammenführender Listen
-                For i As Integer = 0 To temporär.Length - 1
-                    ReDim Preserve geFilterteDateien(geFilterteDateien.Length)
-                    geFilterteDateien(geFilterteDateien.Length - 1) = temporär(i)
+                For i As Integer = 0 To gefilterteListe2.Length - 1
+                    ReDim Preserve gefilterteListe1(gefilterteListe1.Length)
+                    gefilterteListe1(gefilterteListe1.Length - 1) = gefilterteListe2(i)
                 Next
             End If
         End If
@@ -159,9 +159,9 @@ Module Module1
             ' count.
             If filter1Ein Then
                 geFiltert = 0
-                geFilterteDateien = filtern2(geFilterteDateien, geFiltert)
+                gefilterteListe1 = filtern2(gefilterteListe1, geFiltert)
             Else
-                geFilterteDateien = filtern2(Dateien, geFiltert)
+                gefilterteListe1 = filtern2(Dateien, geFiltert)
             End If
         End If
 
@@ -169,8 +169,8 @@ Module Module1
         ' every listed name is downloaded.
         If filter1Ein = True Or filter2Ein = True Then
             My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Gefilterte Dateien: " & geFiltert, True)
-            ReDim Dateien(geFilterteDateien.Length - 1)
-            Dateien = geFilterteDateien
+            ReDim Dateien(gefilterteListe1.Length - 1)
+            Dateien = gefilterteListe1
         End If
 
         Return Dateien
@@ -183,11 +183,10 @@ Module Module1
     Private Function filtern1(filter As String, Dateien() As String, ByRef gefilterteDateien As Integer) As String()
         'Prozedur filtert nach Dateinamen
         Dim gefundeneDateien(0) As String
-        Dim testString, Suchbegriff As String
-        Suchbegriff = filter
+        Dim testString As String
         For i As Integer = 0 To Dateien.Length - 1
             testString = Left(Dateien(i), filter.Length)
-            If testString.Equals(Suchbegriff) Then
+            If testString.Equals(filter) Then
                 gefundeneDateien(gefundeneDateien.Length - 1) = Dateien(i)
                 gefilterteDateien += 1
                 ReDim Preserve gefundeneDateien(gefundeneDateien.Length)
@@ -205,11 +204,10 @@ Module Module1
     Private Function filtern2(Dateien() As String, ByRef gefilterteDateien As Integer) As String()
         'Function, die nach Dateiextension filtert
         Dim gefundeneDateien(0) As String
-        Dim testString, Suchbegriff As String
-        Suchbegriff = Filter3
+        Dim testString As String
         For i As Integer = 0 To Dateien.Length - 1
             testString = Right(Dateien(i), Filter3.Length)
-            If testString.Equals(Suchbegriff) Then
+            If testString.Equals(Filter3) Then
                 gefundeneDateien(gefundeneDateien.Length - 1) = Dateien(i)
                 gefilterteDateien += 1
                 ReDim Preserve gefundeneDateien(gefundeneDateien.Length)
@@ -225,8 +223,8 @@ Module Module1
         'Kopieren aller Dateien auf Rechner in Verzeichniss
 
         'Zählen der Dateien, damit die Abbruchbedingung die zu kopierenden Dateien abdeckt
-        Dim gelesen As Integer = 0
-        Dim Fertige As Integer = 0
+        Dim kopierteDateien As Integer = 0
+        Dim abgelehnteDateien As Integer = 0
 
         For x As Integer = 0 To Dateien.Length - 1
             ' With Overwrite False an existing local file raises IOException, which leads into the
@@ -234,7 +232,7 @@ Module Module1
             Try
                 'Normales Kopieren
                 My.Computer.Network.DownloadFile(URI & "\" & Dateien(x), lokalerPfad(Dateien(x)), User, Passwort, showUI:=False, Connectiontimeout:=100000, Overwrite:=Overwrite)
-                gelesen += 1
+                kopierteDateien += 1
 
             Catch ex As IOException
                 'Fehlerbehandlung bei Konflikt -> Abfrage welcher Modus gewählt wurde
@@ -243,7 +241,7 @@ Module Module1
                 Try
                     If Ueberschreiben = 2 Then
                         My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Die Datei " & Dateien(x) & " ist schon vorhanden und wird nicht überschrieben. ", True)
-                        Fertige += 1
+                        abgelehnteDateien += 1
                     ElseIf Ueberschreiben = 3 Then
                         Dim title As String = "Datei Überschreiben?"
                         Dim text As String = "Soll die Datei " & Dateien(x) & " überschrieben werden?"
@@ -251,21 +249,21 @@ Module Module1
                         Dim response As MsgBoxResult = MsgBox(text, style, title)
                         If response = MsgBoxResult.Yes Then
                             My.Computer.Network.DownloadFile(URI & "\" & Dateien(x), lokalerPfad(Dateien(x)), User, Passwort, showUI:=False, Connectiontimeout:=100000, Overwrite:=True)
-                            gelesen += 1
+                            kopierteDateien += 1
                         Else
-                            Fertige += 1
+                            abgelehnteDateien += 1
                         End If
 
                     ElseIf Ueberschreiben = 4 Then
-                        Dim listRequest As Net.FtpWebRequest = Net.WebRequest.Create(URI & "\" & Dateien(x))
-                        listRequest.Method = Net.WebRequestMethods.Ftp.GetDateTimestamp
-                        listRequest.Credentials = New Net.NetworkCredential(User, Passwort)
-                        Using listResponse As Net.FtpWebResponse = listRequest.GetResponse()
-                            If listResponse.LastModified > FileSystem.FileDateTime(lokalerPfad(Dateien(x))) Then
+                        Dim DatumRequest As Net.FtpWebRequest = Net.WebRequest.Create(URI & "\" & Dateien(x))
+                        DatumRequest.Method = Net.WebRequestMethods.Ftp.GetDateTimestamp
+                        DatumRequest.Credentials = New Net.NetworkCredential(User, Passwort)
+                        Using DatumResponse As Net.FtpWebResponse = DatumRequest.GetResponse()
+                            If DatumResponse.LastModified > FileSystem.FileDateTime(lokalerPfad(Dateien(x))) Then
                                 My.Computer.Network.DownloadFile(URI & "\" & Dateien(x), lokalerPfad(Dateien(x)), User, Passwort, showUI:=False, Connectiontimeout:=100000, Overwrite:=True)
-                                gelesen += 1
+                                kopierteDateien += 1
                             Else
-                                Fertige += 1
+                                abgelehnteDateien += 1
                             End If
                         End Using
                     Else
@@ -285,11 +283,11 @@ Module Module1
         Next
         'Abspeichern des Logs je nach Datum
         Dim Jetzt As Date = Now
-        If Fertige > 0 Then
-            My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Abgelehnte Dateien: " & Fertige, True)
+        If abgelehnteDateien > 0 Then
+            My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Abgelehnte Dateien: " & abgelehnteDateien, True)
         End If
 
-        My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Kopierte Dateien: " & gelesen & vbCrLf, True)
+        My.Computer.FileSystem.WriteAllText("Log.txt", vbCrLf & "Kopierte Dateien: " & kopierteDateien & vbCrLf, True)
         My.Computer.FileSystem.WriteAllText("Log.txt", "Ende Kopieren: " & Jetzt & vbCrLf & vbCrLf, True)
         ' The current time becomes the log file name. Dots and colons are replaced because a colon
         ' is not allowed in Windows file names.
